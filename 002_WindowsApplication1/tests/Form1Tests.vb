@@ -1,0 +1,64 @@
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class Form1Tests
+
+    ''' <summary>Clicks a button of a new Form1 and gives the texts of the messages it showed.</summary>
+    Private Function Click(button As Func(Of Form1, Button)) As List(Of String)
+        Using form As New Form1(), messages As New MessageBoxes()
+            form.Show()
+            button(form).PerformClick()
+            Return messages.Texts
+        End Using
+    End Function
+
+    <Xunit.Fact>
+    Public Sub Image2ByteGivesPngBytesThatByte2ImageReadsBack()
+        Using form As New Form1()
+            Dim bitmap As Image = New Bitmap(3, 2)
+            Dim bytes As Byte() = form.Image2Byte(bitmap)
+            Xunit.Assert.Equal("PNG", Text.Encoding.ASCII.GetString(bytes, 1, 3))
+            Xunit.Assert.Equal(New Size(3, 2), form.Byte2Image(bytes).Size)
+            Xunit.Assert.Null(form.Byte2Image(form.Image2Byte(Nothing)))
+        End Using
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub DiskFileWritesEachPageAsPngAndShowsTheCount()
+        Dim pages As String() = {Application.StartupPath & "/out_pg_0001.png", Application.StartupPath & "/out_pg_0002.png"}
+        Array.ForEach(pages, AddressOf IO.File.Delete)
+
+        Xunit.Assert.EndsWith("nRet =  2", Click(Function(form) form.DiskFile).Single())
+        For Each page In pages
+            Using png As Image = Image.FromFile(page)
+                Xunit.Assert.Equal(New Size(612, 792), png.Size)
+            End Using
+        Next
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub MemoryShowsTheTextOfEachPage()
+        Dim messages = Click(Function(form) form.Memory)
+
+        Xunit.Assert.Equal(2, messages.Count)
+        Xunit.Assert.StartsWith("Example one, page one." & vbLf & "The parser reads this text line by line.", messages(0))
+        Xunit.Assert.StartsWith("Example one, page two.", messages(1))
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub PageByPageShowsEachPageAndSaysWhenOneHasNoText()
+        Dim messages = Click(Function(form) form.PageByPage)
+
+        Xunit.Assert.Equal(3, messages.Count)
+        Xunit.Assert.StartsWith("Example two, page one.", messages(0))
+        Xunit.Assert.Equal("This page hasn't text contents.", messages(1))
+        Xunit.Assert.StartsWith("Example two, page three.", messages(2))
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub GetPageCountShowsTheSameCountFromBothCalls()
+        Dim message = Click(Function(form) form.GetPageCount).Single()
+
+        Xunit.Assert.Contains("GetAllPagesCount() return: 4", message)
+        Xunit.Assert.Contains("GetPageCount() return: 4", message)
+    End Sub
+End Class
