@@ -1,26 +1,4 @@
-<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
-
-Public Class Form1Tests
-
-    ''' <summary>Clicks a button of a new Form1 and gives the texts of the messages it showed.</summary>
-    Private Function Click(button As Func(Of Form1, Button)) As List(Of String)
-        Using form As New Form1(), messages As New MessageBoxes()
-            form.Show()
-            button(form).PerformClick()
-            Return messages.Texts
-        End Using
-    End Function
-
-    <Xunit.Fact>
-    Public Sub Image2ByteGivesPngBytesThatByte2ImageReadsBack()
-        Using form As New Form1()
-            Dim bitmap As Image = New Bitmap(3, 2)
-            Dim bytes As Byte() = form.Image2Byte(bitmap)
-            Xunit.Assert.Equal("PNG", Text.Encoding.ASCII.GetString(bytes, 1, 3))
-            Xunit.Assert.Equal(New Size(3, 2), form.Byte2Image(bytes).Size)
-            Xunit.Assert.Null(form.Byte2Image(form.Image2Byte(Nothing)))
-        End Using
-    End Sub
+Partial Public Class Form1Tests
 
     <Xunit.Fact>
     Public Sub DiskFileWritesEachPageAsPngAndShowsTheCount()
