@@ -124,6 +124,12 @@ Public Class Form1
         strMsg = strInputFile & vbCrLf & strOutputFile & vbCrLf & strOptions & vbCrLf & "nRet = " & Str(nRet)
         MsgBox(strMsg)
 
+        ' The parser returns the pages it wrote, 0 or less when it fails, and then there is no
+        ' HTML page of this PDF to read.
+        If nRet <= 0 Then
+            Return
+        End If
+
         Dim strHtmlFile As String
 
         strHtmlFile = Application.StartupPath & "\out_pg_0001.htm"
@@ -241,28 +247,28 @@ Public Class Form1
 
         strOutputFile = Application.StartupPath & "\modified.pdf"
 
-        If LeftBox.Text = "" Then
+        If Not IsNumeric(LeftBox.Text) Then
             MsgBox("Please input a correct 'Left' value for text which you want to replace")
             Return
         End If
 
-        If TopBox.Text = "" Then
+        If Not IsNumeric(TopBox.Text) Then
             MsgBox("Please input a correct 'Top' value for text which you want to replace")
             Return
         End If
 
-        If WidthBox.Text = "" Then
+        If Not IsNumeric(WidthBox.Text) Then
             MsgBox("Please input a correct 'Width' value for text which you want to replace")
             Return
         End If
 
-        If HeightBox.Text = "" Then
+        If Not IsNumeric(HeightBox.Text) Then
             MsgBox("Please input a correct 'Height' value for text which you want to replace")
             Return
         End If
 
-        ' Only empty input is rejected above. CInt throws on text such as "abc" or values beyond
-        ' Int32, and rounds "12.5" to 12 and "13.5" to 14.
+        ' Input that is not a number is rejected above. CInt still throws on values beyond Int32,
+        ' and rounds "12.5" to 12 and "13.5" to 14.
         X = CInt(LeftBox.Text)
         y = CInt(TopBox.Text)
         nWidth = CInt(WidthBox.Text)

@@ -18,20 +18,31 @@ Partial Public Class Form1Tests
                    End Sub)
     End Function
 
+    ''' <summary>Chooses the file in a shown Form1's dialog, as its OK button raises FileOk, and gives the messages and the Text Mode tab.</summary>
+    Private Function LoadPdf(pdf As String, ByRef html As String) As List(Of String)
+        Dim shown As String = Nothing
+        LoadPdf = Run(Sub(form)
+                          form.OpenFileDialog1.FileName = pdf
+                          GetType(FileDialog).GetMethod("OnFileOk", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.OpenFileDialog1, {New ComponentModel.CancelEventArgs()})
+                          shown = form.HTMLContents.Text
+                      End Sub)
+        html = shown
+    End Function
+
     <Xunit.Fact>
     Public Sub LoadPdfFileShowsThePageAsHtmlWithTheBoxOfEachTextLine()
         IO.File.Delete(Application.StartupPath & "/out_pg_0001.png")
         Dim html As String = Nothing
-        Dim messages = Run(Sub(form)
-                               form.OpenFileDialog1.FileName = Sample
-                               ' The file chosen in the dialog, as its OK button raises FileOk.
-                               GetType(FileDialog).GetMethod("OnFileOk", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.OpenFileDialog1, {New ComponentModel.CancelEventArgs()})
-                               html = form.HTMLContents.Text
-                           End Sub)
+        Dim messages = LoadPdf(Sample, html)
 
         Xunit.Assert.EndsWith("nRet =  1", messages.Single())
         Xunit.Assert.Contains("left:108px;top:194px;width:32px;height:8px;white-space:nowrap"">Voucher</div>", html)
         Xunit.Assert.True(IO.File.Exists(Application.StartupPath & "/out_pg_0001.png"))
+
+        ' A file the parser cannot read shows its return code, and not the page left by the last load.
+        messages = LoadPdf(GetType(Form1Tests).Assembly.Location, html)
+        Xunit.Assert.EndsWith("nRet =  0", messages.Single())
+        Xunit.Assert.Equal("", html)
     End Sub
 
     <Xunit.Fact>
@@ -53,9 +64,10 @@ Partial Public Class Form1Tests
     End Sub
 
     <Xunit.Fact>
-    Public Sub ReplaceAsksForAnEmptyPdfNameOrFieldAndWritesNothing()
+    Public Sub ReplaceAsksForAnEmptyPdfNameOrAFieldThatIsNoNumberAndWritesNothing()
         Xunit.Assert.Equal("Please select a PDF file first", Replace("", "108", "194", "Voucher", "Receipt").Single())
         Xunit.Assert.Equal("Please input a correct 'Left' value for text which you want to replace", Replace(Sample, "", "194", "Voucher", "Receipt").Single())
+        Xunit.Assert.Equal("Please input a correct 'Top' value for text which you want to replace", Replace(Sample, "108", "abc", "Voucher", "Receipt").Single())
         Xunit.Assert.False(IO.File.Exists(Modified))
     End Sub
 

@@ -195,6 +195,8 @@ Public Class Form1
         ' The handle-based count is shown next to the path-based count from the same file for
         ' comparison.
         nRet = VeryPDF_PDFParserSDK_GetAllPagesCount(nID)
+        VeryPDF_PDFParserSDK_Free(nID)
+        nID = 0
 
         s = "PageCount of """ + lpPDFFile + """ file is:" + vbCrLf
         s = s + "VeryPDF_PDFParserSDK_GetAllPagesCount() return:" + Str(nRet) + vbCrLf

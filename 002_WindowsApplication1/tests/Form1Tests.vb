@@ -32,11 +32,19 @@ Partial Public Class Form1Tests
         Xunit.Assert.StartsWith("Example two, page three.", messages(2))
     End Sub
 
+    Private Declare Function VeryPDF_PDFParserSDK_GetHandle Lib "pdfparsersdk2.dll" (ByVal lpPDFFile As String, ByVal lpOptions As String) As Integer
+    Private Declare Function VeryPDF_PDFParserSDK_GetAllPagesCount Lib "pdfparsersdk2.dll" (ByVal hPDFParserData As Integer) As Integer
+
     <Xunit.Fact>
-    Public Sub GetPageCountShowsTheSameCountFromBothCalls()
+    Public Sub GetPageCountShowsTheSameCountFromBothCallsAndFreesItsHandle()
+        ' The stand-in numbers handles in order, so the button's handle is the one after this.
+        Dim handle = VeryPDF_PDFParserSDK_GetHandle(Application.StartupPath & "/example3_tst1.pdf", "")
+
         Dim message = Click(Function(form) form.GetPageCount).Single()
 
         Xunit.Assert.Contains("GetAllPagesCount() return: 4", message)
         Xunit.Assert.Contains("GetPageCount() return: 4", message)
+        Xunit.Assert.Equal(4, VeryPDF_PDFParserSDK_GetAllPagesCount(handle))
+        Xunit.Assert.Equal(0, VeryPDF_PDFParserSDK_GetAllPagesCount(handle + 1))
     End Sub
 End Class
