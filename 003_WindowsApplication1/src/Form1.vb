@@ -59,7 +59,7 @@ Public Class Form1
     End Function
 #End Region
 
-    Private Sub DiskFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestSDK.Click
+    Private Sub TestSDK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestSDK.Click
         Dim nRet As Integer
         Dim nDPI As Integer = 300
         Dim strPDFFile As String = Application.StartupPath & "\F_COC.pdf"
