@@ -94,7 +94,7 @@ Public Class Form1
 
         ' Set before parsing because ParserPDFFile and Replace_Click both take the input path from
         ' this box.
-        PDFFileName.Text = OpenFileDialog1.FileName.ToString
+        PDFFileName.Text = OpenFileDialog1.FileName
 
         ' The stream only checks that the file opens and is closed at once; the parser is given
         ' the path.
@@ -106,8 +106,6 @@ Public Class Form1
     End Sub
 
     Private Sub ParserPDFFile()
-        Dim npage As Integer = 300
-
         Dim nRet As Int32
         Dim strInputFile As String
         Dim strOutputFile As String
@@ -227,8 +225,6 @@ Public Class Form1
 
         Dim strInputFile As String
         Dim strOutputFile As String
-        Dim strOptions As String
-        Dim strMsg As String
 
         Dim nDPIY As Integer = 72
 
